@@ -23,7 +23,7 @@ Namespace GalraNix
         ' The current furnace cooresponds to the observables.
         Private Shared m_SelectedFurnaceIndex As Integer
 
-        Public ReadOnly Property GetFurnace(ByVal FurnaceIndex As Integer) As BaseFurnace
+        Public ReadOnly Property GetFurnace(ByVal FurnaceIndex As Integer) As BaseFurnace Implements IGetDataAccessLayer.Item
             Get
                 ' Throws KeyNotFoundException for any index other than the 0 and 1 loaded in the
                 ' constructor.

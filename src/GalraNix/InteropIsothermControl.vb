@@ -121,7 +121,7 @@ Public Class InteropIsothermControl
             ' The handler must come off the furnace still held in m_SelectedFurnace before the
             ' field changes, then go on the new one, so SelectedPieceChanged listens to one
             ' furnace only. Both lookups need a valid index into Furnace.
-            RemoveHandler DataProvider.Furnace(m_SelectedFurnace).SelectedPieceChanged, AddressOf SelectedPieceChanged
+            RemoveHandler DataProvider.Item(m_SelectedFurnace).SelectedPieceChanged, AddressOf SelectedPieceChanged
 
             ' With the Selected method the passed value is ignored and the provider's current
             ' index is used, so reading the property back can differ from what was set.
@@ -131,7 +131,7 @@ Public Class InteropIsothermControl
                 m_SelectedFurnace = DataProvider.SelectedFurnaceIndex
             End If
 
-            AddHandler DataProvider.Furnace(m_SelectedFurnace).SelectedPieceChanged, AddressOf SelectedPieceChanged
+            AddHandler DataProvider.Item(m_SelectedFurnace).SelectedPieceChanged, AddressOf SelectedPieceChanged
 
         End Set
     End Property
@@ -160,7 +160,7 @@ Public Class InteropIsothermControl
             If PieceSelectionUpdateMethod = UpdateMethod.Fixed Then
                 m_SelectedPiece = value
             Else
-                m_SelectedPiece = DataProvider.Furnace(SelectedFurnace).SelectedPieceID
+                m_SelectedPiece = DataProvider.Item(SelectedFurnace).SelectedPieceID
             End If
 
         End Set
@@ -207,7 +207,7 @@ Public Class InteropIsothermControl
         ' SelectedPiece, which reads from that furnace.
         SelectedFurnace = DataProvider.SelectedFurnaceIndex
 
-        SelectedPiece = DataProvider.Furnace(SelectedFurnace).SelectedPieceID
+        SelectedPiece = DataProvider.Item(SelectedFurnace).SelectedPieceID
 
         'Note: OnCreateControl is not raised on the user control when using the
         'ActiveX Interop and is up to the developer to call it, but, you 
@@ -345,7 +345,7 @@ Public Class InteropIsothermControl
         ' Any exception during the lookup falls back to an all-zero grid, drawn as a 3 by 4
         ' DimGray image, so a missing furnace or piece draws grey instead of throwing here.
         Try
-            t = DataProvider.Furnace(SelectedFurnace).Contents(SelectedPiece).IsothermTemperatures
+            t = DataProvider.Item(SelectedFurnace).Contents(SelectedPiece).IsothermTemperatures
         Catch ex As Exception
             t = New Double(2, 3) {{0, 0, 0, 0}, _
                             {0, 0, 0, 0}, _
@@ -406,7 +406,7 @@ Public Class InteropIsothermControl
             SelectedFurnace = FurnaceIndex
 
             If PieceSelectionUpdateMethod = UpdateMethod.Selected Then
-                SelectedPiece = DataProvider.Furnace(SelectedFurnace).SelectedPieceID
+                SelectedPiece = DataProvider.Item(SelectedFurnace).SelectedPieceID
             End If
 
             Refresh()
