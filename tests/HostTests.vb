@@ -111,15 +111,20 @@ Public Class HostTests
 
     <Fact>
     Public Sub RegisterFunctionsMarkAndUnmarkEachControlsClassId()
-        For Each control As Type In {GetType(GalraNix.InteropIsothermControl), GetType(GalraNix.InteropSelectionControl),
-                                     GetType(GalraNix.InteropFurnaceSelector), GetType(InteropSelectionControl),
-                                     GetType(CoreFurnace.InteropIsothermControl)}
-            Dim regasm = Sub(attribute As Type) control.GetMethods(BindingFlags.NonPublic Or BindingFlags.Static) _
-                .Single(Function(method) method.IsDefined(attribute, False)).Invoke(Nothing, {control})
+        Dim controls() As Type = {GetType(GalraNix.InteropIsothermControl), GetType(GalraNix.InteropSelectionControl),
+                                  GetType(GalraNix.InteropFurnaceSelector), GetType(InteropSelectionControl),
+                                  GetType(CoreFurnace.InteropIsothermControl)}
+        Dim regasm = Sub(control As Type, attribute As Type) control.GetMethods(BindingFlags.NonPublic Or BindingFlags.Static) _
+            .Single(Function(method) method.IsDefined(attribute, False)).Invoke(Nothing, {control})
+        ' All five are registered first, as regasm does for the assembly, so a CLSID that two
+        ' classes share loses its entries when the first of them is unregistered.
+        For Each control As Type In controls
+            regasm(control, GetType(ComRegisterFunctionAttribute))
+        Next
+        For Each control As Type In controls
             Dim controlKey As String = "CLSID\{" & control.GetField("ClassId").GetValue(Nothing).ToString().ToUpperInvariant() & "}\Control"
-            regasm(GetType(ComRegisterFunctionAttribute))
             Assert.NotNull(Registry.ClassesRoot.OpenSubKey(controlKey))
-            regasm(GetType(ComUnregisterFunctionAttribute))
+            regasm(control, GetType(ComUnregisterFunctionAttribute))
             Assert.Null(Registry.ClassesRoot.OpenSubKey(controlKey))
         Next
     End Sub

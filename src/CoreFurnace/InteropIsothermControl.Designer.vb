@@ -11,6 +11,8 @@ Partial Class InteropIsothermControl
     Protected Overloads Overrides Sub Dispose( _
                 ByVal disposing As Boolean)
         If disposing AndAlso Not components Is Nothing Then components.Dispose()
+        ' Unhooks EDataChanged, so the shared provider neither keeps nor repaints this control.
+        If disposing Then IsothermDataProvider = Nothing
         MyBase.Dispose(disposing)
     End Sub
 

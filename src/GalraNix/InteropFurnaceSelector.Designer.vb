@@ -11,6 +11,8 @@ Partial Class InteropFurnaceSelector
         If disposing AndAlso Not components Is Nothing Then
             components.Dispose()
         End If
+        ' Unhooks the provider's events, so the shared provider neither keeps nor calls this control.
+        If disposing Then DataProvider = Nothing
         MyBase.Dispose(disposing)
     End Sub
 

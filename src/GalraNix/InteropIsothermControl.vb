@@ -29,11 +29,11 @@ Public Class InteropIsothermControl
     ' clients will no longer be able to access the class.
     ' These are intended for advanced users only.
     ' The interface of the class. Used with the Class Property
-    Public Const ClassId As String = "4b6a3dec-edd0-4cf7-a786-e455040bc132"
+    Public Const ClassId As String = "67170f02-af30-4043-b894-dd68c92602bb"
     'Public interface associated with class
-    Public Const InterfaceId As String = "8cb8eaa0-9cd4-4374-89d3-929b3aed4963"
+    Public Const InterfaceId As String = "0b83ec97-7dc7-4f7f-9d68-4333946f0f6d"
     'Events interface
-    Public Const EventsId As String = "24e8934b-d90a-427c-88ff-bf4b2c759d24"
+    Public Const EventsId As String = "c0f24ac6-90c5-4080-aac2-4b1e8bdd0a98"
 
 #End Region ' Component Interop GUIDs
 
@@ -354,7 +354,8 @@ Public Class InteropIsothermControl
 
         ' Dimension the bitmap according to the 
         ' temperature grid, set the resolution to
-        ' (1, 1) with 100% scale
+        ' (1, 1) with 100% scale; the last paint's bitmap is released first
+        If myBitmap IsNot Nothing Then myBitmap.Dispose()
         myBitmap = New Bitmap(t.GetUpperBound(0) + 1, t.GetUpperBound(1) + 1)
 
         ' Loop through the pixels to create the bitmap

@@ -9,6 +9,12 @@ Partial Class InteropSelectionControl
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        ' Unhooks the provider's and the furnace's events, so the shared provider neither keeps
+        ' nor calls this control.
+        If disposing AndAlso DataProvider IsNot Nothing Then
+            RemoveHandler DataProvider.Item(m_SelectedFurnace).SelectedPieceChanged, AddressOf SelectedPieceChanged
+            DataProvider = Nothing
+        End If
         MyBase.Dispose(disposing)
     End Sub
 

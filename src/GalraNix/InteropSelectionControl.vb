@@ -16,9 +16,9 @@ Public Class InteropSelectionControl
     ' These GUIDs provide the COM identity for this class 
     ' and its COM interfaces. If you change them, existing 
     ' clients will no longer be able to access the class.
-    Public Const ClassId As String = "17b5878a-a064-49d9-b96c-a9aa684befbc"
-    Public Const InterfaceId As String = "f2c51776-0f2d-4126-8bf4-0ffdf8c56656"
-    Public Const EventsId As String = "06f97490-1c65-41da-b74e-512ed75fc765"
+    Public Const ClassId As String = "2457edff-cf0a-4455-99e5-3c729a4e78d7"
+    Public Const InterfaceId As String = "edc1e118-a598-46df-a336-363cb7cad0e3"
+    Public Const EventsId As String = "3bad13a5-f403-4122-aab2-c1346362890e"
 #End Region
 
 #Region "COM Registration"
